@@ -31,9 +31,7 @@ Public Class CSMO
         'Gibt alle SQL-Server im Netzwerk an
         Dim mydt As DataTable = SmoApplication.EnumAvailableSqlServers(False) 'auch Netzwerkserver mit absuchen
         Dim result As String()
-        ' ReDim takes the upper bound, so the array has Count+1 slots; with 3 servers, index 3
-        ' stays Nothing.
-        ReDim result(mydt.Rows.Count)
+        ReDim result(mydt.Rows.Count - 1)
         MessageBox.Show(mydt.Rows.Count.ToString)
         For ix As Integer = 0 To mydt.Rows.Count - 1
             ' Only the first column of each row is returned.
@@ -62,9 +60,7 @@ Public Class CSMO
                 sc.Add(result.Name)
             End If
         Next
-        ' The upper bound sc.Count gives one slot more than there are names, so the last element
-        ' stays Nothing.
-        Dim rc(sc.Count) As String
+        Dim rc(sc.Count - 1) As String
         sc.CopyTo(rc, 0)
         Return rc
     End Function
@@ -89,7 +85,7 @@ Public Class CSMO
             Next
         Catch
         End Try
-        Dim rc(sc.Count) As String
+        Dim rc(sc.Count - 1) As String
         sc.CopyTo(rc, 0)
         Return rc
     End Function
