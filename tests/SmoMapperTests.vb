@@ -24,11 +24,11 @@ Public Class SmoMapperTests
     End Sub
 
     <Fact>
-    Public Sub ListsTheServerInMessagesAndReturnsIt()
+    Public Sub ListsTheServerWithoutAnyMessage()
         Dim result As String() = Nothing
         Dim messages = Dialogs.Shown(Sub() result = smo.GetAllSQLServers())
         Assert.Equal({"localhost"}, result)
-        Assert.Equal({": 1", ": localhost"}, messages)
+        Assert.Empty(messages)
     End Sub
 
     <Fact>
@@ -47,9 +47,11 @@ Public Class SmoMapperTests
     End Sub
 
     <Fact>
-    Public Sub ListsTablesAndNoneForAnUnknownDatabase()
+    Public Sub ListsTablesAndShowsTheFailureForAnUnknownDatabase()
         Assert.Equal({"orte", "personen"}, smo.GetAllTables("smotest"))
-        Assert.Empty(smo.GetAllTables("gibtesnicht"))
+        Dim tables As String() = Nothing
+        Assert.Single(Dialogs.Shown(Sub() tables = smo.GetAllTables("gibtesnicht")))
+        Assert.Empty(tables)
     End Sub
 
     <Fact>

@@ -32,11 +32,9 @@ Public Class CSMO
         Dim mydt As DataTable = SmoApplication.EnumAvailableSqlServers(False) 'auch Netzwerkserver mit absuchen
         Dim result As String()
         ReDim result(mydt.Rows.Count - 1)
-        MessageBox.Show(mydt.Rows.Count.ToString)
         For ix As Integer = 0 To mydt.Rows.Count - 1
             ' Only the first column of each row is returned.
             result(ix) = mydt.Rows(ix).Item(0).ToString
-            MessageBox.Show(mydt.Rows(ix).Item(0).ToString)
         Next
         Return result
     End Function
@@ -76,14 +74,15 @@ Public Class CSMO
         End If
         Dim db As Database = srv.Databases.Item(databasename)
         Dim sc As New StringCollection
-        ' Any error while reading the tables is caught, so callers get the names collected so far,
-        ' possibly none.
+        ' An error while reading the tables (an unknown database too) is shown, and callers get the
+        ' names collected so far, possibly none.
         Try
             Dim result As Table
             For Each result In db.Tables
                 sc.Add(result.Name)
             Next
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
         Dim rc(sc.Count - 1) As String
         sc.CopyTo(rc, 0)
