@@ -68,7 +68,7 @@ Public Class DorbeTiaTests
     End Sub
 
     <Fact>
-    Public Sub CurrentFormPersonenEnablesTheNetButtonAndNoFormDisablesIt()
+    Public Sub CurrentFormPersonenEnablesTheNetButtonAndAnyOtherObjectDisablesIt()
         window.App.DoCmd.OpenForm("Orte")
         Assert.False(Button(".NET-Fenster anzeigen").Enabled)
         window.App.DoCmd.OpenForm("Personen")
@@ -76,14 +76,19 @@ Public Class DorbeTiaTests
         window.App.Forms.Item("Personen").Close()
         Assert.False(Button(".NET-Fenster anzeigen").Enabled)
         Assert.ThrowsAny(Of Exception)(Function() window.App.Forms.Item("Personen"))
+        window.App.DoCmd.OpenForm("Personen")
+        Assert.True(Button(".NET-Fenster anzeigen").Enabled)
+        window.App.DoCmd.OpenForm("Orte")
+        Assert.False(Button(".NET-Fenster anzeigen").Enabled)
     End Sub
 
     <Fact>
-    Public Sub NetButtonShowsSurnameAndTablesInForm1()
+    Public Sub NetButtonShowsSurnameAndTablesInForm1EvenWithNoSurname()
         Button("Fenster öffnen").PerformClick()
-        Dim shown = Dialogs.Shown(Sub() Button(".NET-Fenster anzeigen").PerformClick(),
-            Function(f) f.Name & ": " & f.Controls("TextBox1").Text & " " & String.Join(",", CType(f.Controls("ListBox1"), ListBox).Items.Cast(Of String)))
-        Assert.Equal({"Form1: Huber Orte,Personen"}, shown)
+        Dim read As Func(Of Form, String) = Function(f) f.Name & ": " & f.Controls("TextBox1").Text & " " & String.Join(",", CType(f.Controls("ListBox1"), ListBox).Items.Cast(Of String))
+        Assert.Equal({"Form1: Huber Orte,Personen"}, Dialogs.Shown(Sub() Button(".NET-Fenster anzeigen").PerformClick(), read))
+        All(window.App.Forms.Item("Personen")).Single(Function(c) c.Name = "Nachname").Text = ""
+        Assert.Equal({"Form1:  Orte,Personen"}, Dialogs.Shown(Sub() Button(".NET-Fenster anzeigen").PerformClick(), read))
     End Sub
 
     <Fact>

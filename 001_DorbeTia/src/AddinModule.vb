@@ -32,8 +32,8 @@ Public Class AddinModule
     Friend WithEvents AdxBackstageEditBox1 As AddinExpress.MSO.ADXBackstageEditBox
     Friend WithEvents AdxBackstageComboBox1 As AddinExpress.MSO.ADXBackstageComboBox
     ''' <summary>
-    ''' Holds the "Personen" form captured when it became the current object. Button 4 reads its
-    ''' surname field from here.
+    ''' Holds the "Personen" form captured when it became the current object, until another object
+    ''' becomes current. Button 4 reads its surname field from here.
     ''' </summary>
     Friend WithEvents accFrm As Microsoft.Office.Interop.Access.Form
     Friend WithEvents AdxRibbonButton2 As AddinExpress.MSO.ADXRibbonButton
@@ -294,24 +294,23 @@ Public Class AddinModule
     End Sub
 
     ''' <summary>
-    ''' Button 4 is enabled only when the form "Personen" becomes the current object; any current
-    ''' object that is not a form disables it again.
+    ''' Button 4 is enabled only when the form "Personen" becomes the current object; any other
+    ''' current object disables it again and clears accFrm.
     ''' </summary>
     Private Sub adxAccessEvents_CurrentObjectChanged(sender As Object, name As String, objType As AddinExpress.MSO.ADXAcObjectType, objState As AddinExpress.MSO.ADXAcObjectState) Handles adxAccessEvents.CurrentObjectChanged
-        If objType = AddinExpress.MSO.ADXAcObjectType.ohtForm Then
-            ' The upper-case comparison matches the form name in any letter case.
-            If name.ToUpper = "PERSONEN" Then
-                Try
-                    ' Forms.Item fails when the form is not open. accFrm is then cleared, so a
-                    ' click on button 4 shows nothing.
-                    accFrm = AccessApp.Forms.Item("Personen")
-                    AdxRibbonButton4.Enabled = True
-                Catch ex As Exception
-                    accFrm = Nothing
-                End Try
-            End If
+        ' The upper-case comparison matches the form name in any letter case.
+        If objType = AddinExpress.MSO.ADXAcObjectType.ohtForm AndAlso name.ToUpper = "PERSONEN" Then
+            Try
+                ' Forms.Item fails when the form is not open. accFrm is then cleared, so a
+                ' click on button 4 shows nothing.
+                accFrm = AccessApp.Forms.Item("Personen")
+                AdxRibbonButton4.Enabled = True
+            Catch ex As Exception
+                accFrm = Nothing
+            End Try
         Else
             AdxRibbonButton4.Enabled = False
+            accFrm = Nothing
         End If
 
     End Sub
@@ -332,20 +331,21 @@ Public Class AddinModule
             Dim frm As New Form1
             Dim ctrl As Microsoft.Office.Interop.Access.TextBox
             ctrl = accFrm.Controls.Item("Nachname")
-            frm.TextBox1.Text = CStr(ctrl.Value).ToString
+            frm.TextBox1.Text = Convert.ToString(ctrl.Value)
 
             ' TableDefs lists every table of the current database, Access system tables included.
             For Each td As Microsoft.Office.Interop.Access.Dao.TableDef In AccessApp.Application.CurrentDb.TableDefs
                 frm.ListBox1.Items.Add(td.Name)
             Next
             frm.ShowDialog()
+            frm.Dispose()
         End If
 
     End Sub
 
     Private Sub AdxRibbonButton2_OnClick_1(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As System.Boolean) Handles AdxRibbonButton2.OnClick
-        ' The form is opened only while no "Personen" form has been captured. Once accFrm is set,
-        ' a click does not open it again.
+        ' The form is opened only while no "Personen" form is captured, that is while it is not
+        ' the current object.
         If IsNothing(accFrm) Then
             AccessApp.DoCmd.OpenForm("Personen")
         End If

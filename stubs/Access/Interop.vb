@@ -86,9 +86,10 @@ Namespace Microsoft.Office.Interop.Access
     Public Class TextBox
         Inherits System.Windows.Forms.TextBox
 
+        ' An empty field is Null, which reaches .NET as DBNull.
         Public ReadOnly Property Value As Object
             Get
-                Return Text
+                Return If(Text = "", DBNull.Value, CObj(Text))
             End Get
         End Property
     End Class
