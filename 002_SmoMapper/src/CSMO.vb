@@ -48,14 +48,14 @@ Public Class CSMO
             srv.ConnectionContext.Login = smo_username
             srv.ConnectionContext.Password = smo_password
         End If
-        Dim result As Database
+        Dim db As Database
         Dim sc As New StringCollection
-        For Each result In srv.Databases
+        For Each db In srv.Databases
             ' System databases are left out, so only user databases are listed.
-            If result.IsSystemObject = True Then
+            If db.IsSystemObject = True Then
                 Continue For
             Else
-                sc.Add(result.Name)
+                sc.Add(db.Name)
             End If
         Next
         Dim rc(sc.Count - 1) As String
@@ -77,9 +77,9 @@ Public Class CSMO
         ' An error while reading the tables (an unknown database too) is shown, and callers get the
         ' names collected so far, possibly none.
         Try
-            Dim result As Table
-            For Each result In db.Tables
-                sc.Add(result.Name)
+            Dim tbl As Table
+            For Each tbl In db.Tables
+                sc.Add(tbl.Name)
             Next
         Catch ex As Exception
             MessageBox.Show(ex.Message)
